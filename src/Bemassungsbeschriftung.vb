@@ -130,6 +130,7 @@ Public Class Bemassungsbeschriftung
 
         Try
             objApp = CType(GetObject(, "SolidEdge.Application"), SolidEdgeFramework.Application)
+            objEnvironment = objApp.ActiveEnvironment
             If objEnvironment.Name.ToString = "Detail" Then
 
                 objDoc = CType(objApp.ActiveDocument, SolidEdgeDraft.DraftDocument)

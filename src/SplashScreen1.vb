@@ -138,6 +138,9 @@ Public NotInheritable Class SplashScreen1
 
         Dim F As New frmEinstellungen
         F.ds = Me.DataSetSeDimPro
+        ' Under Mono a grid without a handle makes its bound columns again when the handle comes,
+        ' in front of the combo column added below; with the handle made first they stay in place.
+        Dim hGrid As IntPtr = F.dgxfix.Handle
         F.dgxfix.DataSource = F.ds.Tables(0)
 
         Dim cboBeschriftungsart As New DataGridViewComboBoxColumn()

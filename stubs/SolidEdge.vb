@@ -72,10 +72,11 @@ Namespace SolidEdgeFramework
         End Sub
     End Class
 
-    Public Class SelectSet
-        Private ReadOnly lstItems As List(Of Object)
+    ''' <summary>A 1-based list, as the collections of the CAD program: Item(Count) is the last entry.</summary>
+    Public MustInherit Class StandInList(Of T)
+        Private ReadOnly lstItems As List(Of T)
 
-        Friend Sub New(lstItems As List(Of Object))
+        Friend Sub New(lstItems As List(Of T))
             Me.lstItems = lstItems
         End Sub
 
@@ -85,10 +86,17 @@ Namespace SolidEdgeFramework
             End Get
         End Property
 
-        ''' <summary>1-based, as the collections of the CAD program.</summary>
-        Public Function Item(Index As Integer) As Object
+        Public Function Item(Index As Integer) As T
             Return lstItems(Index - 1)
         End Function
+    End Class
+
+    Public Class SelectSet
+        Inherits StandInList(Of Object)
+
+        Friend Sub New(lstItems As List(Of Object))
+            MyBase.New(lstItems)
+        End Sub
     End Class
 
     Public Enum SolidEdgeCommandConstants
@@ -100,22 +108,11 @@ End Namespace
 Namespace SolidEdgeFrameworkSupport
 
     Public Class Dimensions
-        Private ReadOnly lstDimensions As List(Of Dimension)
+        Inherits SolidEdgeFramework.StandInList(Of Dimension)
 
         Friend Sub New(lstDimensions As List(Of Dimension))
-            Me.lstDimensions = lstDimensions
+            MyBase.New(lstDimensions)
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return lstDimensions.Count
-            End Get
-        End Property
-
-        ''' <summary>1-based: Item(Count) is the last dimension.</summary>
-        Public Function Item(Index As Integer) As Dimension
-            Return lstDimensions(Index - 1)
-        End Function
     End Class
 
     ''' <summary>A Dimension element of the draft file; each property set is written back at once.</summary>

@@ -25,7 +25,7 @@ Public Class Bemassungsbeschriftung
 
     ''' <summary>
     ''' Changes only the dimension with the highest index on the active sheet. With no dimensions,
-    ''' the text and tolerance steps are skipped.
+    ''' nothing is changed.
     ''' </summary>
     Sub ÄndernLetzte(ByVal drowPräfix As DataRow, ByVal drowToleranz As DataRow)
 
@@ -78,7 +78,6 @@ Public Class Bemassungsbeschriftung
 
             'gehoert unter Preferences - Drawing/Misc nicht als eigenständige Bemaßung
             objDim.Style.AutoSuppressDiameter = True
-        End If
 
         Try
             ' Column 8 is read by index, not by name. The Try swallows a missing column or a
@@ -93,6 +92,7 @@ Public Class Bemassungsbeschriftung
         Catch ex As Exception
 
         End Try
+        End If
 
 
     End Sub
@@ -258,11 +258,9 @@ Public Class Bemassungsbeschriftung
             objDim.Style.AutoSuppressDiameter = True
 
 
-        Next iCount
-
         Try
-            ' This runs after the loop, so only the last selected dimension gets the column-8
-            ' display type. Values other than "0" to "3" leave it unchanged.
+            ' Each selected dimension gets the column-8 display type. Values other than "0" to
+            ' "3" leave it unchanged.
             Dim sausgabe As String = drowPräfix(8).ToString
             If sausgabe = "0" Then
                 'konventionelle Bemaßung
@@ -278,6 +276,7 @@ Public Class Bemassungsbeschriftung
         Catch ex As Exception
 
         End Try
+        Next iCount
 
     End Sub
 
@@ -304,6 +303,7 @@ Public Class Bemassungsbeschriftung
             ' or "".
             Dim rKey As Microsoft.Win32.RegistryKey = Reg.OpenSubKey(sKey, True)
             sValue = rKey.GetValue(sEntry).ToString
+            rKey.Close()
 
             Return True
             Exit Function
@@ -324,6 +324,7 @@ Public Class Bemassungsbeschriftung
             Dim sValue As String
             Dim rKey As Microsoft.Win32.RegistryKey = Reg.OpenSubKey(sKey, True)
             sValue = rKey.GetValue(sEntry).ToString
+            rKey.Close()
 
             Return sValue
             Exit Function

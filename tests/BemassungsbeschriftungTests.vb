@@ -10,14 +10,14 @@ Public Class BemassungsbeschriftungTests
     End Function
 
     <Fact>
-    Public Sub AktuelleÄndern_ClassAndLeerDisplayTypes_AndTheLastDimensionTakesColumn8()
+    Public Sub AktuelleÄndern_ClassDisplayType_AndEachDimensionTakesColumn8()
         Dim strZeichnung As String = Zeichnung("<Dimension Selected=""true"" Value=""1""/><Dimension Selected=""true"" Value=""2""/>")
         ' "Passung": class H7 and type 3.
         Call New Bemassungsbeschriftung().aktuelleändern(Stil(1), Toleranz(1))
         Assert.All(Bemassungen(strZeichnung), Sub(d) Assert.Equal({"Ø", "", "", "", "", "1", "3", Nothing, Nothing, "H7", "true"}, d))
-        ' "Ohne Wert": Leer hides every value (8); the last one then gets type 0's display type 1.
+        ' "Ohne Wert": Leer hides the value (8), then type 0's display type 1 follows on each.
         Call New Bemassungsbeschriftung().aktuelleändern(Stil(4), Toleranz(4))
-        Assert.Equal({"8", "1"}, Bemassungen(strZeichnung).Select(Function(d) d(6)))
+        Assert.Equal({"1", "1"}, Bemassungen(strZeichnung).Select(Function(d) d(6)))
     End Sub
 
     <Fact>

@@ -160,6 +160,7 @@ Public NotInheritable Class SplashScreen1
         F.dgToleranzen.DataSource = F.ds.Tables(1)
         F.ShowDialog(Me)
         Me.DataSetSeDimPro = F.ds
+        F.Dispose()
         DataSetSeDimPro.AcceptChanges()
         ' Grafikgenerieren appends, so the list must be emptied first; otherwise the labels would
         ' pick up the old images at the front of the list.
@@ -171,6 +172,7 @@ Public NotInheritable Class SplashScreen1
             Dim drToleranz As DataRow = DataSetSeDimPro.Tables(1).Rows(intTolid)
             Grafikgenerieren(drPrefix, (drToleranz), I)
         Next
+        GroupBox1.Controls(0).Dispose()
         GroupBox1.Controls.Clear()
         Dim tlpO As New TableLayoutPanel
         Me.Height = 124
@@ -303,29 +305,29 @@ Public NotInheritable Class SplashScreen1
         End If
 
 
-        If drToleranz("Klasse") <> "" Then
+        If drToleranz("Klasse").ToString <> "" Then
             s2 = gr.MeasureString(drToleranz("Klasse").ToString, f)
             sKlasse = s2.Width
 
         End If
 
-        If IsNothing(drToleranz("ToleranzPlus")) And IsNothing(drToleranz("ToleranzMinus")) Then
+        If drToleranz("ToleranzPlus").ToString = "" And drToleranz("ToleranzMinus").ToString = "" Then
             se2 = 0
         End If
 
-        If drToleranz("ToleranzPlus") <> "" And IsNothing(drToleranz("ToleranzMinus")) Then
+        If drToleranz("ToleranzPlus").ToString <> "" And drToleranz("ToleranzMinus").ToString = "" Then
             s2 = gr.MeasureString(drToleranz("ToleranzPlus").ToString, fSubfix)
             se2 = s2.Width
         End If
 
-        If IsNothing(drToleranz("ToleranzPlus")) And drToleranz("ToleranzMinus") <> "" Then
+        If drToleranz("ToleranzPlus").ToString = "" And drToleranz("ToleranzMinus").ToString <> "" Then
             s2 = gr.MeasureString(drToleranz("ToleranzMinus").ToString, fSubfix)
             se2 = s2.Width
         End If
 
         ' Plus and minus are drawn one above the other at the same x, so only the wider one
         ' counts.
-        If drToleranz("ToleranzPlus") <> "" And drToleranz("ToleranzMinus") <> "" Then
+        If drToleranz("ToleranzPlus").ToString <> "" And drToleranz("ToleranzMinus").ToString <> "" Then
             s2 = gr.MeasureString(drToleranz("ToleranzPlus").ToString, fSubfix)
             Dim s3 As SizeF
             s3 = gr.MeasureString(drToleranz("ToleranzMinus").ToString, fSubfix)
@@ -342,6 +344,8 @@ Public NotInheritable Class SplashScreen1
         ' 60 px caption makes it 65.
         X = Math.Max(so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2 + sSuffixBreite3 + seSuffix + se1 + sKlasse + se2 + sTolplusminus, intbreite4)
 
+        gr.Dispose()
+        bm.Dispose()
         bm = New Bitmap(X, 70)
         gr = Graphics.FromImage(bm)
         gr.Clear(Color.White)
@@ -373,16 +377,20 @@ Public NotInheritable Class SplashScreen1
         gr.DrawString(drPrefix("Subfix").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite, sPrefix + 37)
         gr.DrawString(drPrefix("Subfix2").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite, sPrefix + 49)
 
-        If drToleranz("Klasse") <> "" Then
+        If drToleranz("Klasse").ToString <> "" Then
             gr.DrawString(drToleranz("Klasse").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2, sPrefix + 20 + 3)
         End If
 
-        If drToleranz("ToleranzPlus") <> "" And drToleranz("ToleranzMinus") <> "" Then
-            gr.DrawString(drToleranz("ToleranzPlus").ToString, fSubfix, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2, sPrefix + 10 + 3)
-            gr.DrawString(drToleranz("ToleranzMinus").ToString, fSubfix, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2, sPrefix + 20 + 3)
+        If drToleranz("ToleranzPlus").ToString <> "" Or drToleranz("ToleranzMinus").ToString <> "" Then
+            gr.DrawString(drToleranz("ToleranzPlus").ToString, fSubfix, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2 + sKlasse, sPrefix + 10 + 3)
+            gr.DrawString(drToleranz("ToleranzMinus").ToString, fSubfix, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2 + sKlasse, sPrefix + 20 + 3)
         End If
         gr.DrawString(drPrefix("Suffix").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2 + se1 + sKlasse + se2 + sTolplusminus, sPrefix + 20 + 3)
         imagearrayList.Add(bm)
+        gr.Dispose()
+        f.Dispose()
+        fSubfix.Dispose()
+        fBeschr.Dispose()
     End Sub
     
     ''' <summary>

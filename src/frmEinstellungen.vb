@@ -22,10 +22,9 @@ Public Class frmEinstellungen
     Private Sub btToluebernehmen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btToluebernehmen.Click
         Dim zeile As Integer
         ' This needs a current row in both grids. Without one, CurrentRow is Nothing.
-        zeile = dgToleranzen.CurrentRow.Index
-        ' The tolerance is stored as a row position in dgToleranzen, not as a key. It is later
-        ' used as an index into ds.Tables(1), so sorting the tolerance grid or deleting rows from
-        ' it changes which tolerance a definition points to.
+        zeile = ds.Tables(1).Rows.IndexOf(CType(dgToleranzen.CurrentRow.DataBoundItem, DataRowView).Row)
+        ' The tolerance is stored as the row's position in ds.Tables(1), not as a key, so deleting
+        ' tolerance rows changes which tolerance a definition points to.
         dgxfix.CurrentRow.Cells("Toleranz").Value = zeile
         dgToleranzen.Visible = False
         btToluebernehmen.Visible = False
@@ -111,28 +110,28 @@ Public Class frmEinstellungen
             vierteBreite = 0
         End If
 
-        If drToleranz.Item("Klasse") <> "" Then
+        If drToleranz.Item("Klasse").ToString <> "" Then
             sizeklasse = g.MeasureString(drToleranz.Item("Klasse").ToString, f)
             fünfteBreite = sizeklasse.Width
         End If
 
-        If IsNothing(drToleranz.Item("ToleranzPlus")) And IsNothing(drToleranz.Item("ToleranzMinus")) Then
+        If drToleranz.Item("ToleranzPlus").ToString = "" And drToleranz.Item("ToleranzMinus").ToString = "" Then
             sechsteBreite = 0
         End If
 
-        If drToleranz.Item("ToleranzPlus") <> "" And IsNothing(drToleranz.Item("ToleranzMinus")) Then
+        If drToleranz.Item("ToleranzPlus").ToString <> "" And drToleranz.Item("ToleranzMinus").ToString = "" Then
             sizeToleranz = g.MeasureString(drToleranz.Item("ToleranzPlus").ToString, ftol)
             sechsteBreite = sizeToleranz.Width
         End If
 
-        If IsNothing(drToleranz.Item("ToleranzPlus")) And drToleranz.Item("ToleranzMinus") <> "" Then
+        If drToleranz.Item("ToleranzPlus").ToString = "" And drToleranz.Item("ToleranzMinus").ToString <> "" Then
             sizeToleranz = g.MeasureString(drToleranz.Item("ToleranzMinus").ToString, ftol)
             sechsteBreite = sizeToleranz.Width
         End If
 
         ' With both limits set, the width is the wider of the two, because they are drawn stacked
         ' at the same x.
-        If drToleranz.Item("ToleranzPlus") <> "" And drToleranz.Item("ToleranzMinus") <> "" Then
+        If drToleranz.Item("ToleranzPlus").ToString <> "" And drToleranz.Item("ToleranzMinus").ToString <> "" Then
             Dim sizetoleranzminus As SizeF
             sizeToleranz = g.MeasureString(drToleranz.Item("ToleranzPlus").ToString, ftol)
             sizetoleranzminus = g.MeasureString(drToleranz.Item("ToleranzMinus").ToString, ftol)
@@ -153,6 +152,8 @@ Public Class frmEinstellungen
         ' The width is the larger of the layout sum and the label width + 5. For example, with
         ' prefix 20, sub/super 10 and suffix 15, the sum is 5+20+3+10+3+15+3 = 59. A label 70 wide
         ' then gives a 75-pixel bitmap.
+        g.Dispose()
+        bm.Dispose()
         bm = New Bitmap(gesamtbreite, 65)
         g = Graphics.FromImage(bm)
 
@@ -168,12 +169,12 @@ Public Class frmEinstellungen
         g.DrawString(drPrefix.Item("Superfix").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst, hoch + 10)
         g.DrawString(drPrefix.Item("Subfix").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst, hoch + 37)
         g.DrawString(drPrefix.Item("Subfix2").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst, hoch + 49)
-        If drToleranz.Item("Klasse") <> "" Then
+        If drToleranz.Item("Klasse").ToString <> "" Then
             g.DrawString(drToleranz.Item("Klasse").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst, hoch + 23)
         End If
-        If drToleranz.Item("ToleranzPlus") <> "" And drToleranz.Item("ToleranzMinus") <> "" Then
-            g.DrawString(drToleranz.Item("ToleranzPlus").ToString, ftol, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst, hoch + 15)
-            g.DrawString(drToleranz.Item("ToleranzMinus").ToString, ftol, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst, hoch + 23)
+        If drToleranz.Item("ToleranzPlus").ToString <> "" Or drToleranz.Item("ToleranzMinus").ToString <> "" Then
+            g.DrawString(drToleranz.Item("ToleranzPlus").ToString, ftol, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst + fünfteBreite, hoch + 15)
+            g.DrawString(drToleranz.Item("ToleranzMinus").ToString, ftol, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst + fünfteBreite, hoch + 23)
         End If
 
         ' The suffix x position adds the class and tolerance widths, so the suffix is placed after
@@ -200,6 +201,10 @@ Public Class frmEinstellungen
 
         ' The list is cleared before each call, so index 0 is always the image just drawn.
         imagearrayList.Add(bm)
+        g.Dispose()
+        f.Dispose()
+        ftol.Dispose()
+        fbeschriftung.Dispose()
 
     End Sub
 

@@ -59,6 +59,13 @@ Module Hilfen
         f.Dimensionändern(Alle(Of Label)(f).First(Function(l) CInt(l.Tag) = intStil), EventArgs.Empty)
     End Sub
 
+    ''' <summary>A style image's upper limit (y 12 to 22) is drawn right of its class on the value line (y 28 to 34).</summary>
+    Sub GrenzeNachKlasse(bm As Bitmap)
+        Dim dunkel = Function(y0 As Integer, y1 As Integer) Enumerable.Range(0, bm.Width).
+            Where(Function(x) Enumerable.Range(y0, y1 - y0 + 1).Any(Function(y) bm.GetPixel(x, y).G < 128))
+        Assert.True(dunkel(12, 22).Min() > dunkel(28, 34).Max())
+    End Sub
+
     Sub Warten(bedingung As Func(Of Boolean))
         Dim ende As Date = Date.Now.AddSeconds(5)
         While Not bedingung() AndAlso Date.Now < ende

@@ -114,6 +114,12 @@ Public Class ToolbarTests
                                    dlg.btToluebernehmen.PerformClick()
                                    Assert.False(dlg.dgToleranzen.Visible)
                                    Assert.Equal(2, CInt(dlg.dgxfix.Rows(0).Cells("Toleranz").Value))
+                                   ' Sorted by a header click, the grid's first row is the table's last.
+                                   dlg.btToleranzendefinieren.PerformClick()
+                                   dlg.dgToleranzen.Sort(dlg.dgToleranzen.Columns("Leer"), ComponentModel.ListSortDirection.Descending)
+                                   dlg.dgToleranzen.CurrentCell = dlg.dgToleranzen.Rows(0).Cells(0)
+                                   dlg.btToluebernehmen.PerformClick()
+                                   Assert.Equal(3, CInt(dlg.dgxfix.Rows(0).Cells("Toleranz").Value))
                                End Sub)
         End Using
     End Sub
@@ -124,13 +130,20 @@ Public Class ToolbarTests
         Using f As SplashScreen1 = Toolbar()
             Dim intStile As Integer = Alle(Of Label)(f).Count
             InEinstellungen(f, Sub(dlg)
-                                   ' New rows with nothing but the data file's defaults, the style on the new tolerance.
-                                   dlg.ds.Tables(1).Rows.Add(dlg.ds.Tables(1).NewRow())
+                                   ' New rows with the data file's defaults, the style on the new tolerance: class H7
+                                   ' and an upper limit alone.
+                                   Dim drTol As DataRow = dlg.ds.Tables(1).NewRow()
+                                   drTol("Klasse") = "H7"
+                                   drTol("ToleranzPlus") = "+0,025"
+                                   dlg.ds.Tables(1).Rows.Add(drTol)
                                    Dim dr As DataRow = dlg.ds.Tables(0).NewRow()
                                    dr("Toleranz") = dlg.ds.Tables(1).Rows.Count - 1
                                    dlg.ds.Tables(0).Rows.Add(dr)
+                                   dlg.dgxfix.CurrentCell = dlg.dgxfix.Rows(intStile).Cells(0)
+                                   GrenzeNachKlasse(CType(CType(dlg.Panel1.Controls(0), Label).Image, Bitmap))
                                End Sub)
             Assert.Equal(intStile + 1, Alle(Of Label)(f).Count)
+            GrenzeNachKlasse(CType(Alle(Of Label)(f).First(Function(l) CInt(l.Tag) = intStile).Image, Bitmap))
             Assert.True(f.Timer1.Enabled)
         End Using
     End Sub

@@ -6,7 +6,7 @@ Public Class frmEinstellungen
     Dim bm As Bitmap
     Dim imagearrayList As New ArrayList
     Dim intZeilenPosition As Integer
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btToleranzendefinieren.Click
+    Private Sub btToleranzendefinieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btToleranzendefinieren.Click
         dgToleranzen.Visible = True
         btToluebernehmen.Visible = True
         btTolAbbrechen.Visible = True

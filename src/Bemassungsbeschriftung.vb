@@ -170,7 +170,7 @@ Public Class Bemassungsbeschriftung
                 Exit Function
             End If
 
-            Dim obj = objSelectSet.Count
+            Dim intAnzahl = objSelectSet.Count
             Dim zaehl As Integer
 
             Try
@@ -185,8 +185,8 @@ Public Class Bemassungsbeschriftung
                 Exit Function
             End Try
 
-            If obj = zaehl Then
-                Return obj
+            If intAnzahl = zaehl Then
+                Return intAnzahl
             Else
                 Return -1
             End If

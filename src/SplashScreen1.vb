@@ -29,7 +29,7 @@ Public NotInheritable Class SplashScreen1
             ' gets, and a value past the last row throws.
             Dim drToleranz As DataRow = DataSetSeDimPro.Tables(1).Rows(intTolid)
 
-            Grafikgenerieren(drPrefix, (drToleranz), I)
+            Grafikgenerieren(drPrefix, drToleranz, I)
         Next
         GroupBox1.Controls.Clear()
         Dim tlpO As New TableLayoutPanel
@@ -114,12 +114,8 @@ Public NotInheritable Class SplashScreen1
         ' The schema is written along with the data so the ReadSchema load in SplashScreen1_Load
         ' restores the same table structure.
         DataSetSeDimPro.WriteXml(strAppPath & "\SeDimPro.xml", XmlWriteMode.WriteSchema)
-        Dim objPoint As New Point
-        objPoint = Me.Location
-        My.Settings.Startposition = objPoint
-        Dim objSize As New Size()
-        objSize = Me.Size
-        My.Settings.Fenstergroesse = objSize
+        My.Settings.Startposition = Me.Location
+        My.Settings.Fenstergroesse = Me.Size
         My.Settings.Save()
         Me.Close()
     End Sub
@@ -170,7 +166,7 @@ Public NotInheritable Class SplashScreen1
             Dim drPrefix As DataRow = DataSetSeDimPro.Tables(0).Rows(I)
             Dim intTolid As Integer = drPrefix("Toleranz")
             Dim drToleranz As DataRow = DataSetSeDimPro.Tables(1).Rows(intTolid)
-            Grafikgenerieren(drPrefix, (drToleranz), I)
+            Grafikgenerieren(drPrefix, drToleranz, I)
         Next
         GroupBox1.Controls(0).Dispose()
         GroupBox1.Controls.Clear()

@@ -218,8 +218,6 @@ Public Class frmEinstellungen
 
     Private Sub dgxfix_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgxfix.CurrentCellChanged
         Dim dr As DataRow
-        ' This local shadows the dgxfix field and refers to the grid that raised the event.
-        Dim dgxfix As DataGridView = CType(sender, DataGridView)
         Dim intzeile As Integer
         Try
             intzeile = dgxfix.CurrentCell.RowIndex

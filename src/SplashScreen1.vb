@@ -265,18 +265,18 @@ Public NotInheritable Class SplashScreen1
         Dim f As New Font("Arial", 9.0F)
         Dim fSubfix As New Font("Arial", 7.0F)
         Dim fBeschr As New Font("Arial", 7.0F)
-        Dim so As Integer = 5
-        Dim sPrefix As Integer = 3
+        Dim sRandLinks As Integer = 5
+        Dim sOben As Integer = 3
         Dim sMaxBreiteSuperfix As Integer
-        Dim se1 As Integer
+        Dim sNominal As Integer
         Dim sKlasse As Integer
-        Dim se2 As Integer
+        Dim sToleranz As Integer
         Dim sTolplusminus As Integer
 
         Dim s2 As SizeF
         s2 = gr.MeasureString(drPrefix("Präfix").ToString, f)
         Dim sPrefixBreite As Integer = s2.Width
-        Dim sSuperfixBreite As Integer = 3
+        Dim sAbstandPräfix As Integer = 3
 
         ' The placeholder "8" is drawn in the same column as the superfix and subfixes, so the
         ' column width is the widest of the four.
@@ -289,15 +289,15 @@ Public NotInheritable Class SplashScreen1
         s2 = gr.MeasureString(drPrefix("Subfix2").ToString, f)
         sMaxBreiteSuperfix = Math.Max(CInt(s2.Width), sMaxBreiteSuperfix)
 
-        Dim sSuffixString2 As Integer = 3
+        Dim sAbstandSuperfix As Integer = 3
 
         s2 = gr.MeasureString(drPrefix("Suffix").ToString, f)
-        Dim sSuffixBreite3 As Integer = s2.Width
+        Dim sSuffixBreite As Integer = s2.Width
 
-        Dim seSuffix As Integer = 3
+        Dim sAbstandSuffix As Integer = 3
 
         If drToleranz("Nominal") = True Then
-            se1 = 0
+            sNominal = 0
         End If
 
 
@@ -308,17 +308,17 @@ Public NotInheritable Class SplashScreen1
         End If
 
         If drToleranz("ToleranzPlus").ToString = "" And drToleranz("ToleranzMinus").ToString = "" Then
-            se2 = 0
+            sToleranz = 0
         End If
 
         If drToleranz("ToleranzPlus").ToString <> "" And drToleranz("ToleranzMinus").ToString = "" Then
             s2 = gr.MeasureString(drToleranz("ToleranzPlus").ToString, fSubfix)
-            se2 = s2.Width
+            sToleranz = s2.Width
         End If
 
         If drToleranz("ToleranzPlus").ToString = "" And drToleranz("ToleranzMinus").ToString <> "" Then
             s2 = gr.MeasureString(drToleranz("ToleranzMinus").ToString, fSubfix)
-            se2 = s2.Width
+            sToleranz = s2.Width
         End If
 
         ' Plus and minus are drawn one above the other at the same x, so only the wider one
@@ -327,29 +327,29 @@ Public NotInheritable Class SplashScreen1
             s2 = gr.MeasureString(drToleranz("ToleranzPlus").ToString, fSubfix)
             Dim s3 As SizeF
             s3 = gr.MeasureString(drToleranz("ToleranzMinus").ToString, fSubfix)
-            se2 = Math.Max(s2.Width, s3.Width)
+            sToleranz = Math.Max(s2.Width, s3.Width)
         End If
 
 
         s2 = gr.MeasureString(drPrefix("Beschriftung").ToString, fBeschr)
-        Dim intbreite4 As Integer = s2.Width + 5
+        Dim sBeschriftung As Integer = s2.Width + 5
 
-        Dim X As Integer
+        Dim sGesamtbreite As Integer
         ' The image is as wide as the dimension line or the caption, whichever is wider. Example:
         ' prefix 10, stack 8, suffix 12 and no class or tolerance give 5+10+3+8+3+12+3 = 44, and a
         ' 60 px caption makes it 65.
-        X = Math.Max(so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2 + sSuffixBreite3 + seSuffix + se1 + sKlasse + se2 + sTolplusminus, intbreite4)
+        sGesamtbreite = Math.Max(sRandLinks + sPrefixBreite + sAbstandPräfix + sMaxBreiteSuperfix + sAbstandSuperfix + sSuffixBreite + sAbstandSuffix + sNominal + sKlasse + sToleranz + sTolplusminus, sBeschriftung)
 
         gr.Dispose()
         bm.Dispose()
-        bm = New Bitmap(X, 70)
+        bm = New Bitmap(sGesamtbreite, 70)
         gr = Graphics.FromImage(bm)
         gr.Clear(Color.White)
         gr.CompositingQuality = CompositingQuality.HighQuality
         gr.SmoothingMode = SmoothingMode.HighQuality
         gr.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
         gr.DrawString(drPrefix("Beschriftung").ToString, fBeschr, System.Drawing.Brushes.DarkBlue, 0, 0)
-        gr.DrawString(drPrefix("Präfix").ToString, f, System.Drawing.Brushes.Black, so, sPrefix + 20 + 3)
+        gr.DrawString(drPrefix("Präfix").ToString, f, System.Drawing.Brushes.Black, sRandLinks, sOben + 20 + 3)
         ' Column 8 of the style row is read by position. A value of 1 draws a frame inset 6 px
         ' left and right and 23 px top and bottom, e.g. y 23 to 47 on the 70 px bitmap.
         Select Case CInt(drPrefix(8))
@@ -363,25 +363,25 @@ Public NotInheritable Class SplashScreen1
 
         ' Leer greys the placeholder value instead of drawing it black.
         If drToleranz("Leer") = False Then
-            gr.DrawString("8", f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite, sPrefix + 20 + 3)
+            gr.DrawString("8", f, System.Drawing.Brushes.Black, sRandLinks + sPrefixBreite + sAbstandPräfix, sOben + 20 + 3)
         Else
-            gr.DrawString("8", f, System.Drawing.Brushes.LightGray, so + sPrefixBreite + sSuperfixBreite, sPrefix + 20 + 3)
+            gr.DrawString("8", f, System.Drawing.Brushes.LightGray, sRandLinks + sPrefixBreite + sAbstandPräfix, sOben + 20 + 3)
         End If
         ' Superfix, nominal, subfix and second subfix share one x and are stacked at y 13, 26, 40
         ' and 52.
-        gr.DrawString(drPrefix("Superfix").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite, sPrefix + 10)
-        gr.DrawString(drPrefix("Subfix").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite, sPrefix + 37)
-        gr.DrawString(drPrefix("Subfix2").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite, sPrefix + 49)
+        gr.DrawString(drPrefix("Superfix").ToString, f, System.Drawing.Brushes.Black, sRandLinks + sPrefixBreite + sAbstandPräfix, sOben + 10)
+        gr.DrawString(drPrefix("Subfix").ToString, f, System.Drawing.Brushes.Black, sRandLinks + sPrefixBreite + sAbstandPräfix, sOben + 37)
+        gr.DrawString(drPrefix("Subfix2").ToString, f, System.Drawing.Brushes.Black, sRandLinks + sPrefixBreite + sAbstandPräfix, sOben + 49)
 
         If drToleranz("Klasse").ToString <> "" Then
-            gr.DrawString(drToleranz("Klasse").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2, sPrefix + 20 + 3)
+            gr.DrawString(drToleranz("Klasse").ToString, f, System.Drawing.Brushes.Black, sRandLinks + sPrefixBreite + sAbstandPräfix + sMaxBreiteSuperfix + sAbstandSuperfix, sOben + 20 + 3)
         End If
 
         If drToleranz("ToleranzPlus").ToString <> "" Or drToleranz("ToleranzMinus").ToString <> "" Then
-            gr.DrawString(drToleranz("ToleranzPlus").ToString, fSubfix, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2 + sKlasse, sPrefix + 10 + 3)
-            gr.DrawString(drToleranz("ToleranzMinus").ToString, fSubfix, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2 + sKlasse, sPrefix + 20 + 3)
+            gr.DrawString(drToleranz("ToleranzPlus").ToString, fSubfix, System.Drawing.Brushes.Black, sRandLinks + sPrefixBreite + sAbstandPräfix + sMaxBreiteSuperfix + sAbstandSuperfix + sKlasse, sOben + 10 + 3)
+            gr.DrawString(drToleranz("ToleranzMinus").ToString, fSubfix, System.Drawing.Brushes.Black, sRandLinks + sPrefixBreite + sAbstandPräfix + sMaxBreiteSuperfix + sAbstandSuperfix + sKlasse, sOben + 20 + 3)
         End If
-        gr.DrawString(drPrefix("Suffix").ToString, f, System.Drawing.Brushes.Black, so + sPrefixBreite + sSuperfixBreite + sMaxBreiteSuperfix + sSuffixString2 + se1 + sKlasse + se2 + sTolplusminus, sPrefix + 20 + 3)
+        gr.DrawString(drPrefix("Suffix").ToString, f, System.Drawing.Brushes.Black, sRandLinks + sPrefixBreite + sAbstandPräfix + sMaxBreiteSuperfix + sAbstandSuperfix + sNominal + sKlasse + sToleranz + sTolplusminus, sOben + 20 + 3)
         imagearrayList.Add(bm)
         gr.Dispose()
         f.Dispose()

@@ -69,7 +69,7 @@ Public Class frmEinstellungen
         Dim sizeToleranz As New SizeF
 
         'Abstände definieren
-        Dim zuerstero As Integer = 5
+        Dim ersteabst As Integer = 5
         Dim zweiteabst, dritteabst, vierteabst As Integer
         Dim Präfixbreite, suberbreite, dritteBreite, vierteBreite, fünfteBreite, sechsteBreite, siebteBreite As Integer
 
@@ -140,15 +140,15 @@ Public Class frmEinstellungen
 
         Dim sizebeschriftung As SizeF
         sizebeschriftung = g.MeasureString(drPrefix.Item("Beschriftung").ToString, fbeschriftung)
-        Dim str_beschriftung As Integer = sizebeschriftung.Width + 5
+        Dim beschriftungsbreite As Integer = sizebeschriftung.Width + 5
 
 
         Dim gesamtbreite As Integer
 
 
         'Gesamtbreite der Grafik berechnen
-        gesamtbreite = Math.Max(zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst + dritteBreite + vierteabst + vierteBreite _
-                                + fünfteBreite + sechsteBreite + siebteBreite, str_beschriftung)
+        gesamtbreite = Math.Max(ersteabst + Präfixbreite + zweiteabst + suberbreite + dritteabst + dritteBreite + vierteabst + vierteBreite _
+                                + fünfteBreite + sechsteBreite + siebteBreite, beschriftungsbreite)
         ' The width is the larger of the layout sum and the label width + 5. For example, with
         ' prefix 20, sub/super 10 and suffix 15, the sum is 5+20+3+10+3+15+3 = 59. A label 70 wide
         ' then gives a 75-pixel bitmap.
@@ -164,22 +164,22 @@ Public Class frmEinstellungen
         g.DrawString(drPrefix.Item("Beschriftung").ToString, fbeschriftung, Brushes.DarkBlue, 0, 0)
         ' Vertical layout in the 65-pixel image: label at 0, superscript at 10, main line at 23,
         ' subscripts at 37 and 49.
-        g.DrawString(drPrefix.Item("Präfix").ToString, f, Brushes.Black, zuerstero, hoch + 23)
-        g.DrawString("8", f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst, hoch + 23)
-        g.DrawString(drPrefix.Item("Superfix").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst, hoch + 10)
-        g.DrawString(drPrefix.Item("Subfix").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst, hoch + 37)
-        g.DrawString(drPrefix.Item("Subfix2").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst, hoch + 49)
+        g.DrawString(drPrefix.Item("Präfix").ToString, f, Brushes.Black, ersteabst, hoch + 23)
+        g.DrawString("8", f, Brushes.Black, ersteabst + Präfixbreite + zweiteabst, hoch + 23)
+        g.DrawString(drPrefix.Item("Superfix").ToString, f, Brushes.Black, ersteabst + Präfixbreite + zweiteabst, hoch + 10)
+        g.DrawString(drPrefix.Item("Subfix").ToString, f, Brushes.Black, ersteabst + Präfixbreite + zweiteabst, hoch + 37)
+        g.DrawString(drPrefix.Item("Subfix2").ToString, f, Brushes.Black, ersteabst + Präfixbreite + zweiteabst, hoch + 49)
         If drToleranz.Item("Klasse").ToString <> "" Then
-            g.DrawString(drToleranz.Item("Klasse").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst, hoch + 23)
+            g.DrawString(drToleranz.Item("Klasse").ToString, f, Brushes.Black, ersteabst + Präfixbreite + zweiteabst + suberbreite + dritteabst, hoch + 23)
         End If
         If drToleranz.Item("ToleranzPlus").ToString <> "" Or drToleranz.Item("ToleranzMinus").ToString <> "" Then
-            g.DrawString(drToleranz.Item("ToleranzPlus").ToString, ftol, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst + fünfteBreite, hoch + 15)
-            g.DrawString(drToleranz.Item("ToleranzMinus").ToString, ftol, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst + fünfteBreite, hoch + 23)
+            g.DrawString(drToleranz.Item("ToleranzPlus").ToString, ftol, Brushes.Black, ersteabst + Präfixbreite + zweiteabst + suberbreite + dritteabst + fünfteBreite, hoch + 15)
+            g.DrawString(drToleranz.Item("ToleranzMinus").ToString, ftol, Brushes.Black, ersteabst + Präfixbreite + zweiteabst + suberbreite + dritteabst + fünfteBreite, hoch + 23)
         End If
 
         ' The suffix x position adds the class and tolerance widths, so the suffix is placed after
         ' them.
-        g.DrawString(drPrefix.Item("Suffix").ToString, f, Brushes.Black, zuerstero + Präfixbreite + zweiteabst + suberbreite + dritteabst + vierteBreite + fünfteBreite + sechsteBreite + siebteBreite, hoch + 23)
+        g.DrawString(drPrefix.Item("Suffix").ToString, f, Brushes.Black, ersteabst + Präfixbreite + zweiteabst + suberbreite + dritteabst + vierteBreite + fünfteBreite + sechsteBreite + siebteBreite, hoch + 23)
 
 
         Dim varBemassung As Integer
@@ -248,16 +248,16 @@ Public Class frmEinstellungen
             ' This relies on Panel1 being the first control in GroupBox1.
             pnlBild = CType(GroupBox1.Controls(0), Panel)
             pnlBild.Controls.Clear()
-            Dim bilderad As Image
+            Dim bild As Image
 
-            bilderad = CType(imagearrayList(0), Image)
+            bild = CType(imagearrayList(0), Image)
             Dim lb_1 As New Label
             ' The label takes the bitmap's width and is docked left, so the whole image is shown
             ' without scaling.
-            lb_1.Width = bilderad.Width
+            lb_1.Width = bild.Width
             lb_1.Dock = DockStyle.Left
             lb_1.AutoSize = False
-            lb_1.Image = bilderad
+            lb_1.Image = bild
             lb_1.BorderStyle = BorderStyle.Fixed3D
             pnlBild.Controls.Add(lb_1)
         Catch ex As Exception
